@@ -37,6 +37,7 @@ Partial Class Form6000
         Me.ComboBoxServices = New System.Windows.Forms.ComboBox()
         Me.TextBoxShowKeyName = New System.Windows.Forms.TextBox()
         Me.Label5 = New System.Windows.Forms.Label()
+        Me.ButtonShowKey = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'Label1
@@ -175,11 +176,21 @@ Partial Class Form6000
         Me.Label5.Text = "ตัวเลือก " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "KeyName"
         Me.Label5.TextAlign = System.Drawing.ContentAlignment.TopCenter
         '
+        'ButtonShowKey
+        '
+        Me.ButtonShowKey.Location = New System.Drawing.Point(12, 146)
+        Me.ButtonShowKey.Name = "ButtonShowKey"
+        Me.ButtonShowKey.Size = New System.Drawing.Size(55, 23)
+        Me.ButtonShowKey.TabIndex = 21
+        Me.ButtonShowKey.Text = "KeyName"
+        Me.ButtonShowKey.UseVisualStyleBackColor = True
+        '
         'Form6000
         '
         Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.ClientSize = New System.Drawing.Size(584, 450)
+        Me.Controls.Add(Me.ButtonShowKey)
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.TextBoxShowKeyName)
         Me.Controls.Add(Me.ComboBoxServices)
@@ -216,4 +227,5 @@ Partial Class Form6000
     Friend WithEvents ComboBoxServices As ComboBox
     Friend WithEvents TextBoxShowKeyName As TextBox
     Friend WithEvents Label5 As Label
+    Friend WithEvents ButtonShowKey As Button
 End Class

@@ -137,7 +137,7 @@ Public Class Form6000
         End If
     End Sub
 
-    Private Sub ButtonShowKey_Click(sender As Object, e As EventArgs)
+    Private Sub ButtonShowKey_Click(sender As Object, e As EventArgs) Handles ButtonShowKey.Click
         If showKey IsNot Nothing Then
             ' Any earlier window is closed first, so only one stays open.
             showKey.Close()

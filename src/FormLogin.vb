@@ -403,6 +403,10 @@ Public Class FormLogin
                 MsgPro.ForeColor = Color.Green
                 MsgPro.Text = "Authentication successful "
                 ToolStripStatusLabel1.Text = " Authentication successful..."
+
+                F6K.setSID = SID
+                F6K.setTkey = TextBoxWSToken.Text.Trim
+                F6K.Show()
             End If
 
         End If
