@@ -133,7 +133,7 @@ Public Module SCAPI
         Dim pin As String = Environment.GetEnvironmentVariable("SCAPI_PIN")
         If pin Is Nothing Then pin = PinPrompt.Ask()
         If pin Is Nothing Then Return Fail(status, ST_CANCELLED)
-        If pin = current.Pin Then
+        If current.Pin IsNot Nothing AndAlso pin = current.Pin Then
             current.TriesLeft = PIN_TRIES
             current.Verified = True
             remain = PIN_TRIES
