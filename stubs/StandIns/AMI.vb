@@ -27,12 +27,10 @@ Public Module AMI
     ''' </summary>
     Public Function AMI_REQUEST(ByRef pStatus As String, ByVal request As String, ByVal requestLen As Integer, ByVal outBuffer As IntPtr, ByVal outMem As Integer, ByRef outSize As Integer, ByVal timeOut As Integer, ByRef statusCode As Integer) As Integer
         outSize = 0
-        statusCode = ST_OK
-        If String.IsNullOrEmpty(session) Then statusCode = ST_NO_SESSION
+        If String.IsNullOrEmpty(session) Then Return Refuse(statusCode, ST_NO_SESSION)
         request = request.Substring(0, requestLen)
-        If statusCode = ST_OK AndAlso (request.Length < 46 OrElse Not request.StartsWith("6000")) Then statusCode = ST_BAD_REQUEST
-        If statusCode = ST_OK AndAlso Not request.Substring(4, 32).All(AddressOf Char.IsLetterOrDigit) Then statusCode = ST_BAD_TOKEN
-        If statusCode <> ST_OK Then Return -1
+        If request.Length < 46 OrElse Not request.StartsWith("6000") Then Return Refuse(statusCode, ST_BAD_REQUEST)
+        If Not request.Substring(4, 32).All(AddressOf Char.IsLetterOrDigit) Then Return Refuse(statusCode, ST_BAD_TOKEN)
 
         Dim keys As New Dictionary(Of String, String)
         For Each pair As String In request.Substring(46).Split("&"c)
@@ -40,13 +38,16 @@ Public Module AMI
             keys(kv(0)) = If(kv.Length > 1, Net.WebUtility.UrlDecode(kv(1)), "")
         Next
         Dim answer() As Byte = Text.Encoding.UTF8.GetBytes("6000" & Search(request.Substring(36, 10), keys))
-        If answer.Length > outMem Then
-            statusCode = ST_TOO_LARGE
-            Return -1
-        End If
+        If answer.Length > outMem Then Return Refuse(statusCode, ST_TOO_LARGE)
         Runtime.InteropServices.Marshal.Copy(answer, 0, outBuffer, answer.Length)
         outSize = answer.Length
+        statusCode = ST_OK
         Return 0
+    End Function
+
+    Private Function Refuse(ByRef statusCode As Integer, ByVal code As Integer) As Integer
+        statusCode = code
+        Return -1
     End Function
 
     ' service is office, version and service code together, such as "0002301042".
