@@ -101,7 +101,7 @@ Public Class Form6000
                     TextBoxOutPut.Text &= Environment.NewLine & Environment.NewLine
 
 
-                    Dim aOutBuffer(pOutSize) As Byte
+                    Dim aOutBuffer(pOutSize - 1) As Byte
                     ' Only the pOutSize bytes the request wrote are copied before parsing.
                     Runtime.InteropServices.Marshal.Copy(pOutBuffer, aOutBuffer, 0, pOutSize)
                     Dim res5000 = New AMI.Recive5000(aOutBuffer)
@@ -128,6 +128,7 @@ Public Class Form6000
 
                     TextBoxOutPut.Text &= "Send String : [" & sInput & Environment.NewLine & "]"
                 End If
+                Runtime.InteropServices.Marshal.FreeHGlobal(pOutBuffer)
             Catch ex As Exception
                 Dim b As Button = sender
                 MessageBox.Show(ex.Message, b.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

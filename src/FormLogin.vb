@@ -218,6 +218,7 @@ Public Class FormLogin
                 ObjucauthenReqstep1.clientversion = "10001"
 
                 ObjucauthenResStep1 = Objucauthenstep1.authenStep1(ObjucauthenReqstep1)
+                Objucauthenstep1.Close()
                 ' XKey is stored before the status check. It is later fed to GetMatchStatus and
                 ' sent again as xkey in step 2.
                 TextBoxKEY.Text = ObjucauthenResStep1.[return].XKey
@@ -374,6 +375,7 @@ Public Class FormLogin
 
         If ST = 3 Then
             ToolStripStatusLabel1.Text = "กำลังเชื่อมต่อกับระบบ Authentication Service เพื่อตรวจสอบความถูกต้องกระบวนการ Match on Card ..."
+            Try
 
 
             ObjucauthenReqStep2.pid = TextBoxPID.Text.Trim
@@ -386,7 +388,7 @@ Public Class FormLogin
 
             ' The token is written out before the status check, but it is shown and saved only on
             ' "E000".
-            TextBoxWSToken.Text = ObjucauthenResStep2.[return].tokenws.ToString
+            TextBoxWSToken.Text = ObjucauthenResStep2.[return].tokenws
 
             If ObjucauthenResStep2.[return].status = "E000" Then
                 ButtonWeb.Visible = True
@@ -404,11 +406,19 @@ Public Class FormLogin
                 MsgPro.Text = "Authentication successful "
                 ToolStripStatusLabel1.Text = " Authentication successful..."
 
+                ' A 6000 form that the user closed is disposed, so a new one is opened.
+                If F6K.IsDisposed Then F6K = New Form6000
                 F6K.setSID = SID
                 F6K.setTkey = TextBoxWSToken.Text.Trim
                 F6K.Show()
+            Else
+                MsgPro.Text = ObjucauthenResStep2.[return].status_desc
             End If
 
+            Catch ex As Exception
+                MsgPro.Text = "E003:ไม่สามารถเชื่อมต่อกับระบบสปสช.ได้"
+                ToolStripStatusLabel1.Text = "พบปัญหาไม่สามารถเชื่อมต่อกับระบบสปสช.ได้..."
+            End Try
         End If
 
     End Sub

@@ -46,6 +46,11 @@ Public Class LoginTests
                    Assert.Matches("^[0-9A-F]{32}$", token)
                    Assert.Equal(PID & "#" & token, IO.File.ReadAllText("nhso_token.txt").TrimEnd())
                    Assert.True(OpenForm(Of Form6000)().Visible)
+
+                   ' The user closes the 6000 form, and the next login opens it again.
+                   OpenForm(Of Form6000)().Close()
+                   f.ButtonLogin.PerformClick()
+                   Assert.True(OpenForm(Of Form6000)().Visible)
                End Sub)
     End Sub
 
@@ -139,16 +144,38 @@ Public Class LoginTests
                    f.ButtonLogin.PerformClick()
                    Assert.StartsWith("E101:", f.MsgPro.Text)
                    Assert.True(f.TextBoxPID.Visible)
+
+                   ' A known card whose key is not the one the service holds is refused at step 2.
+                   UseCards("Stand-in Reader 1|1101700230015|03F1A2B3C4D5E6F7|นาย#สมชาย##ใจดี|1234|00000000000000000000000000000000|UID")
+                   Environment.SetEnvironmentVariable("SCAPI_PIN", "1234")
+                   f.ButtonRefresh.PerformClick()
+                   f.ButtonLogin.PerformClick()
+                   Assert.StartsWith("E201:", f.MsgPro.Text)
+                   Assert.False(f.ButtonWeb.Visible)
                End Sub)
     End Sub
 
     <Fact>
-    Sub ServiceDownGivesE003()
+    Sub ServiceDownAtEitherStepGivesE003()
         Ui.StopAuthen()
         Ui.Run(Sub()
                    Dim f = Shown(Of FormLogin)()
                    f.ButtonLogin.PerformClick()
                    Assert.StartsWith("E003:", f.MsgPro.Text)
+               End Sub)
+
+        ' The service stops while the PIN is asked for, after step 1 and before step 2.
+        Ui.StartAuthen()
+        Ui.Run(Sub()
+                   Dim f = Shown(Of FormLogin)()
+                   WithDialogs(AddressOf f.ButtonLogin.PerformClick,
+                               Sub(w)
+                                   Ui.StopAuthen()
+                                   w.Controls("pinBox").Text = "1234"
+                                   w.AcceptButton.PerformClick()
+                               End Sub)
+                   Assert.StartsWith("E003:", f.MsgPro.Text)
+                   Assert.False(f.ButtonWeb.Visible)
                End Sub)
     End Sub
 End Class

@@ -34,7 +34,7 @@ Public Module SCAPI
     End Class
 
     Private ReadOnly readers As New List(Of KeyValuePair(Of String, Card))
-    ' Cards by card ID, so the PIN tries stay counted when the reader list is read again.
+    ' Cards by their data line, so the PIN tries stay counted when the reader list is read again.
     Private ReadOnly cards As New Dictionary(Of String, Card)
     Private current As Card
 
@@ -46,9 +46,9 @@ Public Module SCAPI
             If line.Trim = "" OrElse line.StartsWith("#") Then Continue For
             Dim f() As String = line.Split("|"c)
             Dim c As Card = Nothing
-            If f.Length >= 7 AndAlso Not cards.TryGetValue(f(2), c) Then
+            If f.Length >= 7 AndAlso Not cards.TryGetValue(line, c) Then
                 c = New Card With {.Pid = f(1), .CardId = f(2), .Name = f(3), .Pin = If(f(4) = "none", Nothing, f(4)), .Key = f(5), .Uid = f(6)}
-                cards(c.CardId) = c
+                cards(line) = c
             End If
             readers.Add(New KeyValuePair(Of String, Card)(f(0), c))
         Next
