@@ -148,7 +148,7 @@ Public Class Form6000
         showKey.Show()
     End Sub
 
-    Private Sub ComboBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxServices.SelectedIndexChanged
+    Private Sub ComboBoxServices_SelectedIndexChanged(sender As Object, e As EventArgs) Handles ComboBoxServices.SelectedIndexChanged
         TextBoxShowKeyName.Text = ""
         Select Case (ComboBoxServices.SelectedIndex)
             Case 0

@@ -40,7 +40,7 @@ Public Class FormLogin
     End Sub
 
     Private Sub ButtonLogin_Click(sender As Object, e As EventArgs) Handles ButtonLogin.Click
-        Const AMI_TIMEOUT As Integer = 1000
+        Const CARD_TIMEOUT As Integer = 1000
 
         ' New Byte(64) sets the upper bound, so the buffer has 65 elements.
         Dim arBCID() As Byte = New Byte(64) {}
@@ -86,7 +86,7 @@ Public Class FormLogin
                 status = -99
                 Dim strATR As String = Space(100)
                 Dim pcchATR As Integer = 0
-                Dim nTimeout As Integer = AMI_TIMEOUT
+                Dim nTimeout As Integer = CARD_TIMEOUT
                 Dim pState As Integer = -999
 
                 returnCode = SCAPI.GetCardStatus(strATR, pcchATR, nTimeout, pState, status)
