@@ -119,7 +119,7 @@ Public Class FormLogin
                     ' Read First & Last Name
                     '===================
                     select_fn = 0
-                    select_part = 17
+                    select_part = ReadPart.PERSONAL
                     datatype_pid = DataType.CHANAME
                     strT = Space(120)
                     returnCode = SCAPI.ReadData(select_fn, select_part, datatype_pid, strT, status)
