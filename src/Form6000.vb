@@ -97,7 +97,6 @@ Public Class Form6000
                 Dim pStatus As String = ""
                 reCode = AMI.AMI_REQUEST(pStatus, sInput, sInput.Length, pOutBuffer, pOutMem, pOutSize, pTimeOut, statusCode)
                 If reCode = 0 Then
-                    Dim sTmp As String = TextBoxOutPut.Text
                     TextBoxOutPut.Text &= Environment.NewLine & Environment.NewLine
 
 

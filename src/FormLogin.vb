@@ -426,7 +426,7 @@ Public Class FormLogin
     Private Sub ButtonWeb_Click(sender As Object, e As EventArgs) Handles ButtonWeb.Click
         ' ButtonWeb is shown only after step 2 returned "E000" and is hidden again at the start of
         ' each login, so this response is the one from the last successful login.
-        Dim MyString As String = "http://ucsearch.nhso.go.th/ucsearch/login_smc.jsp?" & ObjucauthenResStep2.[return].paramname.ToString & "=" & ObjucauthenResStep2.[return].param & "&pid=" & TextBoxPID.Text.ToString.Trim & "&" & ObjucauthenResStep2.[return].pidname.Trim & "=" & TextBoxPID.Text.ToString
+        Dim MyString As String = "http://ucsearch.nhso.go.th/ucsearch/login_smc.jsp?" & ObjucauthenResStep2.[return].paramname.ToString & "=" & ObjucauthenResStep2.[return].param & "&pid=" & TextBoxPID.Text.Trim & "&" & ObjucauthenResStep2.[return].pidname.Trim & "=" & TextBoxPID.Text
 
         Process.Start(MyString)
 
@@ -463,7 +463,6 @@ Public Class FormLogin
             Me.ActiveControl = ButtonLogin
         Else
             'ListReader
-            Dim ErrorDetail As String = "Return Code = [" & returnCode & " ] " & System.Environment.NewLine & "Status Code = [ " & status & " ] " & scapi_stt.GetStatus(status) & System.Environment.NewLine & "ไม่พบเครื่องอ่านบัตร"
             MsgPro.Text = "E001:ไม่พบเครื่องอ่านบัตร กรุณาตรวจสอบเครื่องอ่านบัตรและกดปุ่ม""Refresh""เพื่อเริ่มต้นใหม่ "
             ' Login stays disabled until a reader list is read successfully.
             ButtonLogin.Enabled = False
